@@ -1,0 +1,35 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+' Each test runs one job through Form1 as the program shows it, on the shipped drug_data that the
+' build copies beside the test assembly.
+Public Class Form1Tests
+
+    Private Shared Function ShownForm1() As Form1
+        IO.Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
+        Dim form As New Form1
+        form.Show()
+        Return form
+    End Function
+
+    Private Shared Function Search(ByVal form As Form1, ByVal text As String) As ListViewItem()
+        form.TextBox1.Text = text
+        form.Button1.PerformClick()
+        Return form.ListView1.Items.Cast(Of ListViewItem)().ToArray()
+    End Function
+
+    <Fact>
+    Public Sub LoadReadsEveryWorkbookButNotTheHeaderOrEmptyRows()
+        Using form As Form1 = ShownForm1()
+            ' 1.xls lists 2.5mg1錠 twice with two codes: it comes back once.
+            Assert.Equal({"2.5mg1錠", "5mg1錠"}, Search(form, "アムロジピン").Select(Function(item) item.SubItems(2).Text).OrderBy(Function(text) text))
+            Assert.Contains(Search(form, "ロキソプロフェン"), Function(item) item.SubItems(2).Text = "100mg10cm×14cm1枚")
+            ' data.xls writes its codes in full-width characters.
+            Assert.Contains(Search(form, "ピタバスタチン"), Function(item) item.SubItems(0).Text = "2189016F1015")
+            Assert.Empty(Search(form, "成分名"))
+            Dim y2 As DataTable = CType(GetType(Form1).GetField("ds", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), DataSet).Tables("y2")
+            Assert.Empty(y2.Select("F3 Is Null"))
+        End Using
+    End Sub
+
+End Class
