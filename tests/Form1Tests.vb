@@ -32,4 +32,37 @@ Public Class Form1Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SearchListsMatchingNamesSortedByName()
+        Using form As Form1 = ShownForm1()
+            Dim items As ListViewItem() = Search(form, "スタチン")
+            Assert.Equal({"アトルバスタチンカルシウム水和物", "ピタバスタチンカルシウム", "ロスバスタチンカルシウム"}, items.Select(Function(item) item.SubItems(1).Text))
+            Assert.Equal({"2189015F2017", "2189016F1015", "2189017F1010"}, items.Select(Function(item) item.SubItems(0).Text))
+            Assert.Equal({"10mg1錠", "1mg1錠", "2.5mg1錠"}, items.Select(Function(item) item.SubItems(2).Text))
+
+            ' An empty box leaves the list as it was.
+            Assert.Equal(3, Search(form, "").Length)
+            ' An apostrophe is searched for as text.
+            Assert.Empty(Search(form, "ア'"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChosenNameListsItsDrugsCheapestFirst()
+        Using form As Form1 = ShownForm1()
+            ' With no row chosen, Button2 changes nothing.
+            form.Button2.PerformClick()
+            Assert.Empty(form.ListView2.Items)
+            Assert.Equal("", form.Label1.Text)
+
+            Search(form, "アムロジピン").First(Function(item) item.SubItems(2).Text = "2.5mg1錠").Selected = True
+            form.Button2.PerformClick()
+            Dim items As ListViewItem() = form.ListView2.Items.Cast(Of ListViewItem)().ToArray()
+            ' 9.8 before 10.1 before 101.5: by number, not as text.
+            Assert.Equal({"9.8", "10.1", "101.5"}, items.Select(Function(item) item.SubItems(2).Text))
+            Assert.Equal({"2171022F1023", "2171022F1015", "2171022F1031"}, items.Select(Function(item) item.SubItems(3).Text))
+            Assert.Equal("【一般名：アムロジピンベシル酸塩　規格：2.5mg1錠】　な医薬品　3件", form.Label1.Text)
+        End Using
+    End Sub
+
 End Class
