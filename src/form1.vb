@@ -326,7 +326,7 @@ Public Class Form1
         'help.htmを開く
         Dim psi As New System.Diagnostics.ProcessStartInfo
         psi.FileName = "IExplore.exe"
-        psi.Arguments = exePath & "\IppanName_help.htm"
+        psi.Arguments = """" & exePath & "\IppanName_help.htm"""
         psi.WindowStyle = ProcessWindowStyle.Normal
         System.Diagnostics.Process.Start(psi)
 

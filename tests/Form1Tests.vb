@@ -65,4 +65,29 @@ Public Class Form1Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub HelpButtonOpensTheHelpPageInTheBrowser()
+        ' A recording IExplore.exe, first on PATH, writes the argument it gets.
+        Dim browser As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(browser)
+        IO.File.WriteAllText(IO.Path.Combine(browser, "IExplore.exe"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > ""$0.arg""" & vbLf)
+        Process.Start("chmod", "+x " & IO.Path.Combine(browser, "IExplore.exe")).WaitForExit()
+        Dim path As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", browser & IO.Path.PathSeparator & path)
+        Try
+            Using form As Form1 = ShownForm1()
+                form.Button3.PerformClick()
+            End Using
+            Dim arg As String = IO.Path.Combine(browser, "IExplore.exe.arg")
+            For wait As Integer = 1 To 50
+                If IO.File.Exists(arg) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Equal(IO.Directory.GetCurrentDirectory() & "\IppanName_help.htm", IO.File.ReadAllText(arg))
+            Assert.True(IO.File.Exists(IO.Path.Combine(IO.Directory.GetCurrentDirectory(), "IppanName_help.htm")))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path)
+        End Try
+    End Sub
+
 End Class
