@@ -33,8 +33,8 @@ Namespace Global.System.Data.OleDb
             If sql.Groups("group").Success Then
                 Dim keys As String() = SplitList(sql.Groups("group").Value)
                 Dim seen As New HashSet(Of String)
-                rows = rows.FindAll(Function(row) seen.Add(String.Join(vbTab, Array.ConvertAll(keys, _
-                    Function(key) If(IsDBNull(Evaluate(key, row)), vbNullChar, "=" & Evaluate(key, row).ToString())))))
+                rows = rows.FindAll(Function(row) seen.Add(String.Join(vbTab, Array.ConvertAll(keys, Function(key) Evaluate(key, row)) _
+                    .Select(Function(value) If(IsDBNull(value), vbNullChar, "=" & value.ToString())))))
             End If
             If sql.Groups("having").Success Then
                 For Each condition As String In Text.RegularExpressions.Regex.Split(sql.Groups("having").Value, "\s+And\s+", _
@@ -43,8 +43,11 @@ Namespace Global.System.Data.OleDb
                     Dim column As String = operands(0).Trim()
                     Dim text As String = operands(1).Trim()
                     ' <> Null keeps the non-null values; <> 'text' keeps the non-null values that differ.
-                    rows = rows.FindAll(Function(row) Not IsDBNull(Evaluate(column, row)) AndAlso _
-                        (text.Equals("Null", StringComparison.OrdinalIgnoreCase) OrElse Evaluate(column, row).ToString() <> text.Trim("'"c)))
+                    rows = rows.FindAll(Function(row)
+                                            Dim value As Object = Evaluate(column, row)
+                                            Return Not IsDBNull(value) AndAlso _
+                                                (text.Equals("Null", StringComparison.OrdinalIgnoreCase) OrElse value.ToString() <> text.Trim("'"c))
+                                        End Function)
                 Next
             End If
 
