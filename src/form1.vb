@@ -58,7 +58,7 @@ Public Class Form1
                 ' Grouping by F1, F3 and F4 gives one row per generic name and strength, with the
                 ' first F2 as its code. HAVING drops empty rows and the header row whose F1 is
                 ' '区分'.
-                .CommandText = "SELECT First(F2) As F2, F3, F4 FROM [告示$] GROUP BY F1, F3, F4 HAVING F1 <> Null And F1 <> '区分'"
+                .CommandText = "SELECT First(F2) As F2, F3, F4 FROM [告示$] GROUP BY F1, F3, F4 HAVING F1 Is Not Null And F1 <> '区分'"
                 .Connection = Connect
             End With
 
@@ -79,7 +79,7 @@ Public Class Form1
         With OleCmd
             ' StrConv with 8 narrows full-width characters in the code to half-width before it is
             ' added to y2.
-            .CommandText = "SELECT First(StrConv(F2, 8)) As F2, F3, F4 FROM [告示$] GROUP BY F1, F3, F4 HAVING F1 <> Null And F1 <> '区分'"
+            .CommandText = "SELECT First(StrConv(F2, 8)) As F2, F3, F4 FROM [告示$] GROUP BY F1, F3, F4 HAVING F1 Is Not Null And F1 <> '区分'"
             .Connection = Connect
         End With
 

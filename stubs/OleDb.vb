@@ -39,14 +39,16 @@ Namespace Global.System.Data.OleDb
             If sql.Groups("having").Success Then
                 For Each condition As String In Text.RegularExpressions.Regex.Split(sql.Groups("having").Value, "\s+And\s+", _
                     Text.RegularExpressions.RegexOptions.IgnoreCase)
-                    Dim operands As String() = condition.Split(New String() {"<>"}, StringSplitOptions.None)
+                    Dim operands As String() = System.Text.RegularExpressions.Regex.Split(condition, "\s+Is\s+Not\s+Null$|<>", _
+                        System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                     Dim column As String = operands(0).Trim()
                     Dim text As String = operands(1).Trim()
-                    ' <> Null keeps the non-null values; <> 'text' keeps the non-null values that differ.
+                    ' Is Not Null keeps the non-null values; <> 'text' keeps the non-null values that differ;
+                    ' <> Null, a comparison with Null, is never true, as in Jet.
                     rows = rows.FindAll(Function(row)
                                             Dim value As Object = Evaluate(column, row)
                                             Return Not IsDBNull(value) AndAlso _
-                                                (text.Equals("Null", StringComparison.OrdinalIgnoreCase) OrElse value.ToString() <> text.Trim("'"c))
+                                                (text = "" OrElse (Not text.Equals("Null", StringComparison.OrdinalIgnoreCase) AndAlso value.ToString() <> text.Trim("'"c)))
                                         End Function)
                 Next
             End If
