@@ -122,15 +122,14 @@ Public Class Form1
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim DV As New DataView
-        Dim TextBox1Text As String = TextBox1.Text
 
         '検索文字列が空だったら
-        If TextBox1Text = "" Then Return
+        If TextBox1.Text = "" Then Return
 
         'LIKE検索で抽出する
         DV = ds.Tables("y2").DefaultView
         ' Doubling quotes keeps an apostrophe in the input from breaking the filter expression.
-        DV.RowFilter = "F3 Like '%" & TextBox1Text.Replace("'", "''") & "%'"
+        DV.RowFilter = "F3 Like '%" & TextBox1.Text.Replace("'", "''") & "%'"
 
         'ソートする
         DV.Sort = "F3"
